@@ -1,0 +1,16 @@
+''' <summary>
+''' Borderless progress window; its label stays hidden until the run shows it.
+''' </summary>
+Public Class ShowForm
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+
+    End Sub
+
+End Class
