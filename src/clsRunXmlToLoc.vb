@@ -118,7 +118,7 @@ Public Class clsRunXmlToLoc
         ' Locator is read for every file, underscore or not, so the setting must exist. With "NO",
         ' underscores become dots and no ".loc" is added.
         If InStr(filenm, "_") > 0 And ConfigurationManager.AppSettings.Get("Locator").ToUpper = "NO" Then
-            filenm = Path.ChangeExtension(filenm, "")
+            filenm = Path.GetFileNameWithoutExtension(filenm)
             filenm = Replace(filenm, "_", ".")
             pathname = outputpath & "\" & filenm
         Else
