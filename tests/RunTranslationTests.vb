@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Windows.Forms
-Imports Xunit
-
 ' One class, so the tests run one at a time: they share DLLPATH. The settings are in App.config.
 Public Class RunTranslationTests
 

@@ -1,5 +1,4 @@
 ' Stand-in for the XML editor's lxl.dll: written from its one caller, clsRunXmlToLoc.xml2locator.
-Imports System.IO
 
 Public Class Conversion
 
