@@ -48,7 +48,7 @@ Public Class clsRunXmlToLoc
             Dim i As Integer = 0
             ' All outputs go to the folder of the first argument, even for files that sit
             ' elsewhere.
-            Dim linfilename As String = If(cmdArgs.Length > 0, Path.GetDirectoryName(cmdArgs(0)), "")
+            Dim linfilename As String = If(cmdArgs.Length > 0, Path.GetDirectoryName(Path.GetFullPath(cmdArgs(0))), "")
             Dim atime As DateTime = Now
             If cmdArgs.Length > 0 Then
                 For i = 0 To cmdArgs.Length - 1
@@ -147,6 +147,7 @@ Public Class clsRunXmlToLoc
             aType.InvokeMember("Xml2Locator", BindingFlags.InvokeMethod, Type.DefaultBinder, aAsmblObject, [paramArray])
             InstreamOut.Close()
         Catch ex As Exception
+            If InstreamOut IsNot Nothing Then InstreamOut.Close()
             MsgBox(ex.Message, , ex.Source)
         End Try
 

@@ -48,6 +48,20 @@ Public Class RunTranslationTests
     End Sub
 
     <Fact>
+    Public Sub PlainFileNameIsConvertedIntoTheCurrentFolder()
+        Dim folder = NewFolder(), current = Environment.CurrentDirectory
+        File.WriteAllText(Path.Combine(folder, "a.xml"), "<a>Hi</a>")
+        Environment.CurrentDirectory = folder
+        Try
+            Run(StandIn, "a.xml")
+        Finally
+            Environment.CurrentDirectory = current
+        End Try
+
+        Assert.Contains("/a" & vbTab & "Hi", File.ReadAllText(Path.Combine(folder, "a.loc")))
+    End Sub
+
+    <Fact>
     Public Sub LocatorNoTurnsUnderscoresIntoDots()
         Dim folder = NewFolder()
         File.WriteAllText(Path.Combine(folder, "x_y.xml"), "<x/>")
