@@ -27,16 +27,16 @@ Public Class clsRunXmlToLoc
             If filepath <> "" And Directory.Exists(filepath) = True Then
                 DLLPATH = filepath
             End If
-            Dim DLLT As String = DLLPATH + "\lxl.dll"
+            Dim dllFile As String = DLLPATH + "\lxl.dll"
 
-            If System.IO.File.Exists(DLLT) = False Then
-                MsgBox(DLLT + Chr(13) + Chr(10) + " Can Not locate your Xmetal installation" + Chr(13) + Chr(10) + "Please add the path to the folder where lxl.dll is installetd to your application config file")
+            If System.IO.File.Exists(dllFile) = False Then
+                MsgBox(dllFile + Chr(13) + Chr(10) + " Can Not locate your Xmetal installation" + Chr(13) + Chr(10) + "Please add the path to the folder where lxl.dll is installetd to your application config file")
 
                 Exit Sub
             End If
             ' Loaded at run time so the build needs no reference to lxl.dll; one instance serves
             ' every file.
-            Dim asmblLoaded As Assembly = Assembly.LoadFrom(DLLT)
+            Dim asmblLoaded As Assembly = Assembly.LoadFrom(dllFile)
             MyType = asmblLoaded.GetType("LXL.Conversion")
             asmblObject = Activator.CreateInstance(MyType)
         Catch ex As Exception
@@ -48,8 +48,8 @@ Public Class clsRunXmlToLoc
             Dim i As Integer = 0
             ' All outputs go to the folder of the first argument, even for files that sit
             ' elsewhere.
-            Dim linfilename As String = If(cmdArgs.Length > 0, Path.GetDirectoryName(Path.GetFullPath(cmdArgs(0))), "")
-            Dim atime As DateTime = Now
+            Dim outputpath As String = If(cmdArgs.Length > 0, Path.GetDirectoryName(Path.GetFullPath(cmdArgs(0))), "")
+            Dim startTime As DateTime = Now
             If cmdArgs.Length > 0 Then
                 For i = 0 To cmdArgs.Length - 1
                     frmShowForm.lbl1.ResetText()
@@ -70,7 +70,7 @@ Public Class clsRunXmlToLoc
                         frmShowForm.PB.Value += 10
                         If isxml = True Then
 
-                            xml2locator(cmdArgs(i), linfilename, asmblObject, MyType)
+                            xml2locator(cmdArgs(i), outputpath, asmblObject, MyType)
                         Else
                             ' Reset so a non-XML argument skips only itself, not every file after
                             ' it.
@@ -88,20 +88,20 @@ Public Class clsRunXmlToLoc
                 frmShowForm.lbl1.Text = "File Name was not offred"
             End If
             'Finally update the progress bar
-            Dim idea As Long = DateDiff(Microsoft.VisualBasic.DateInterval.Second, atime, Now)
-            Dim adiur As String
+            Dim seconds As Long = DateDiff(Microsoft.VisualBasic.DateInterval.Second, startTime, Now)
+            Dim duration As String
             ' Exactly 60 seconds stays "60 Second"; 135 seconds shows "2 Minute 15 Second".
-            If idea > 60 Then
-                Dim minutes As Double = Int(idea / 60)
-                adiur = minutes.ToString & " Minute " & (idea Mod 60) & " Second "
+            If seconds > 60 Then
+                Dim minutes As Double = Int(seconds / 60)
+                duration = minutes.ToString & " Minute " & (seconds Mod 60) & " Second "
             Else
-                adiur = idea.ToString + " Second "
+                duration = seconds.ToString + " Second "
             End If
             frmShowForm.PB.Value += 20
             ' The count is every argument, including non-XML files that were skipped.
             frmShowForm.lbl1.Text = "Process Complete for " & cmdArgs.Length & " Locator files"
 
-            MsgBox("Process Complete " & cmdArgs.Length & "  files processed in " & adiur & Chr(13) & Chr(10) & "Following lxl.dll was used" & Chr(13) & Chr(10) & DLLPATH & "\lxl.dll")
+            MsgBox("Process Complete " & cmdArgs.Length & "  files processed in " & duration & Chr(13) & Chr(10) & "Following lxl.dll was used" & Chr(13) & Chr(10) & DLLPATH & "\lxl.dll")
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -127,21 +127,21 @@ Public Class clsRunXmlToLoc
 
 
         Dim objStyReader As StreamReader
-        Dim StrOutput As String
+        Dim StrXml As String
         Dim InstreamOut As Stream
         Dim [paramArray]() As Object
         Try
 
 
             objStyReader = New StreamReader(filenamepath)
-            StrOutput = objStyReader.ReadToEnd()
+            StrXml = objStyReader.ReadToEnd()
             objStyReader.Close()
             ' FileMode.Create overwrites an existing output file of the same name.
             InstreamOut = File.Open(pathname, FileMode.Create)
             ' Upper bound 2 gives three arguments, passed by position to Xml2Locator, so their
             ' order and types must match its signature.
             [paramArray] = New Object(2) {}
-            [paramArray](0) = StrOutput
+            [paramArray](0) = StrXml
             [paramArray](1) = InstreamOut
             [paramArray](2) = False
             aType.InvokeMember("Xml2Locator", BindingFlags.InvokeMethod, Type.DefaultBinder, aAsmblObject, [paramArray])
