@@ -30,7 +30,7 @@ Public Class clsRunXmlToLoc
             Dim dllFile As String = DLLPATH + "\lxl.dll"
 
             If System.IO.File.Exists(dllFile) = False Then
-                MsgBox(dllFile + Chr(13) + Chr(10) + " Can Not locate your Xmetal installation" + Chr(13) + Chr(10) + "Please add the path to the folder where lxl.dll is installetd to your application config file")
+                MsgBox(dllFile + vbCrLf + " Can Not locate your Xmetal installation" + vbCrLf + "Please add the path to the folder where lxl.dll is installetd to your application config file")
 
                 Exit Sub
             End If
@@ -101,7 +101,7 @@ Public Class clsRunXmlToLoc
             ' The count is every argument, including non-XML files that were skipped.
             frmShowForm.lbl1.Text = "Process Complete for " & cmdArgs.Length & " Locator files"
 
-            MsgBox("Process Complete " & cmdArgs.Length & "  files processed in " & duration & Chr(13) & Chr(10) & "Following lxl.dll was used" & Chr(13) & Chr(10) & DLLPATH & "\lxl.dll")
+            MsgBox("Process Complete " & cmdArgs.Length & "  files processed in " & duration & vbCrLf & "Following lxl.dll was used" & vbCrLf & DLLPATH & "\lxl.dll")
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
