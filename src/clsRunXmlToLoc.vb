@@ -112,7 +112,6 @@ Public Class clsRunXmlToLoc
         If Directory.Exists(outputpath) = False Then
             Directory.CreateDirectory(outputpath)
         End If
-        Dim setncopyall As Boolean = False
         Dim filenm As String = Path.GetFileName(filenamepath)
         Dim pathname As String
         ' Locator is read for every file, underscore or not, so the setting must exist. With "NO",
